@@ -1,0 +1,114 @@
+Imports WeatherMonitor.ServiceReference1
+
+Imports System.Linq
+Imports System.Xml.Linq
+Imports System.Collections.Generic
+Imports System.ServiceModel
+
+Imports Telerik.Windows.Controls.Map
+Imports System.Windows
+
+
+Namespace WeatherMonitor
+''' <summary>
+''' Location search, current-location lookup and the Bing Maps id, all through the weather service.
+''' </summary>
+Public Class SearchHelper
+    Private Shared bingMapsApplicationId As String
+    Private Shared hostAddress As EndpointAddress
+
+    ''' <summary>
+    ''' Every other call sets its client endpoint to hostAddress, so this must run before them.
+    ''' </summary>
+    Public Shared Sub InitializeHostAddress()
+        hostAddress = WeatherServiceHelper.GetHostAddress()
+    End Sub
+    Public Shared Sub GetBingMapsAppId(completedCallback As Action(Of String))
+        ' The id is fetched once and cached. When it is already cached, nothing happens and
+        ' completedCallback is not called.
+        If String.IsNullOrEmpty(bingMapsApplicationId) Then
+            Dim service = New WeatherServiceClient()
+
+            service.Endpoint.Address = hostAddress
+            AddHandler service.GetBingMapsAplicationIdCompleted, Function(s, e)
+                                                                      bingMapsApplicationId = e.Result
+                                                                      completedCallback(bingMapsApplicationId)
+                                                                      Return Nothing
+                                                                  End Function
+
+            service.GetBingMapsAplicationIdAsync()
+        End If
+
+    End Sub
+
+    Public Shared Sub SearchLocationWWO(searchString As String, onSearchComplete As Action(Of List(Of GeoLocationInformation)))
+
+        ' The client is created and the request is started on the UI dispatcher. Results arrive
+        ' through the completed event.
+        Deployment.Current.Dispatcher.BeginInvoke(Function()
+                                                      Dim service = New WeatherServiceClient()
+
+                                                      service.Endpoint.Address = hostAddress
+                                                      AddHandler service.GetLocationDataCompleted, Function(s, e)
+                                                                                                       Dim results = ParseLocationsInformation(e.Result)
+                                                                                                       onSearchComplete(results)
+                                                                                                       Return Nothing
+                                                                                                   End Function
+
+                                                      service.GetLocationDataAsync(searchString)
+                                                      Return Nothing
+                                                  End Function)
+
+    End Sub
+
+
+    Public Shared Sub GetCurrentLocationInfo(onSearchComplete As Action(Of GeoLocationInformation))
+        Deployment.Current.Dispatcher.BeginInvoke(Function()
+                                                      Dim service = New WeatherServiceClient()
+
+                                                      service.Endpoint.Address = hostAddress
+                                                      AddHandler service.GetCurrentLocationCompleted, Function(s, e)
+                                                                                                          ' onSearchComplete receives Nothing when the reply
+                                                                                                          ' contains no result element.
+                                                                                                          Dim result = ParseLocationsInformation(e.Result).FirstOrDefault()
+                                                                                                          onSearchComplete(result)
+                                                                                                          Return Nothing
+                                                                                                      End Function
+
+                                                      service.GetCurrentLocationAsync()
+                                                      Return Nothing
+                                                  End Function)
+
+    End Sub
+
+
+    Private Shared Function ParseLocationsInformation(locationsXml As String) As List(Of GeoLocationInformation)
+        Dim locations = XElement.Parse(locationsXml, System.Xml.Linq.LoadOptions.None)
+        Dim locationsData As New List(Of GeoLocationInformation)()
+
+        ' Each result element becomes one location, in document order. The list is empty when
+        ' there are none.
+        For Each node In locations.Descendants("result")
+            Dim locationInfo As New GeoLocationInformation()
+            ' Invariant culture keeps the decimal point in coordinates independent of the user
+            ' culture.
+            Dim lat As Double = Convert.ToDouble(node.Descendants("latitude").First().Value, System.Globalization.CultureInfo.InvariantCulture)
+            Dim lon As Double = Convert.ToDouble(node.Descendants("longitude").First().Value, System.Globalization.CultureInfo.InvariantCulture)
+            ' The area name serves as both FriendlyDisplayName and Area.
+            Dim displayName As String = node.Descendants("areaName").First().Value.ToUpperFirstLetter()
+            Dim country As String = node.Descendants("country").First().Value.ToUpperFirstLetter()
+            locationInfo.Center = New Location(lat, lon)
+            locationInfo.FriendlyDisplayName = displayName
+            locationInfo.Area = displayName
+            locationInfo.Country = country
+            locationInfo.Latitude = lat
+            locationInfo.Longitude = lon
+
+            locationsData.Add(locationInfo)
+        Next
+
+        Return locationsData
+    End Function
+
+End Class
+End Namespace
