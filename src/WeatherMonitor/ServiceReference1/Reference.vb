@@ -5,6 +5,31 @@ Option Explicit On
 Namespace WeatherMonitor.ServiceReference1
     
     <System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0"),  _
+     System.ServiceModel.ServiceContractAttribute(ConfigurationName:="ServiceReference1.WeatherService")>  _
+    Public Interface WeatherService
+        
+        <System.ServiceModel.OperationContractAttribute(AsyncPattern:=true, Action:="http://tempuri.org/WeatherService/GetData", ReplyAction:="http://tempuri.org/WeatherService/GetDataResponse")>  _
+        Function BeginGetData(ByVal latitude As Double, ByVal longitude As Double, ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult
+        
+        Function EndGetData(ByVal result As System.IAsyncResult) As String
+        
+        <System.ServiceModel.OperationContractAttribute(AsyncPattern:=true, Action:="http://tempuri.org/WeatherService/GetLocationData", ReplyAction:="http://tempuri.org/WeatherService/GetLocationDataResponse")>  _
+        Function BeginGetLocationData(ByVal searchString As String, ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult
+        
+        Function EndGetLocationData(ByVal result As System.IAsyncResult) As String
+        
+        <System.ServiceModel.OperationContractAttribute(AsyncPattern:=true, Action:="http://tempuri.org/WeatherService/GetCurrentLocation", ReplyAction:="http://tempuri.org/WeatherService/GetCurrentLocationResponse")>  _
+        Function BeginGetCurrentLocation(ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult
+        
+        Function EndGetCurrentLocation(ByVal result As System.IAsyncResult) As String
+        
+        <System.ServiceModel.OperationContractAttribute(AsyncPattern:=true, Action:="http://tempuri.org/WeatherService/GetBingMapsAplicationId", ReplyAction:="http://tempuri.org/WeatherService/GetBingMapsAplicationIdResponse")>  _
+        Function BeginGetBingMapsAplicationId(ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult
+        
+        Function EndGetBingMapsAplicationId(ByVal result As System.IAsyncResult) As String
+    End Interface
+    
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0"),  _
      System.Diagnostics.DebuggerStepThroughAttribute()>  _
     Partial Public Class GetDataCompletedEventArgs
         Inherits System.ComponentModel.AsyncCompletedEventArgs
