@@ -33,7 +33,7 @@ Public Class IsolatedStorageHelper
     Private Shared Function [Get](ByVal fileName As String) As String
         Dim data As String = String.Empty
 
-        Using storage As IsolatedStorageFile = IsolatedStorageFile.GetUserStoreForApplication()
+        Using storage As IsolatedStorageFile = IsolatedStorageFile.GetUserStoreForDomain()
             Try
                 ' OpenOrCreate means a missing file reads as an empty string, and an empty file is
                 ' created.
@@ -63,7 +63,7 @@ Public Class IsolatedStorageHelper
     End Function
 
     Private Shared Sub Save(ByVal data As String, ByVal fileName As String)
-        Using storage As IsolatedStorageFile = IsolatedStorageFile.GetUserStoreForApplication()
+        Using storage As IsolatedStorageFile = IsolatedStorageFile.GetUserStoreForDomain()
             ' FileMode.Create truncates an existing file, so each save replaces the previous
             ' content.
             Using isolatedStream As New IsolatedStorageFileStream(fileName, FileMode.Create, storage)
