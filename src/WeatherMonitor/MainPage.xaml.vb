@@ -28,6 +28,19 @@ Partial Public Class MainPage
                                       End Function)
 
         AddHandler Loaded, AddressOf MainPage_Loaded
+        SearchHelper.GetCurrentLocationInfo(AddressOf ShowWeather)
+    End Sub
+
+    ''' <summary>
+    ''' Adds the place's weather to the map's dynamic layer and centres the map on it.
+    ''' </summary>
+    Private Sub ShowWeather(ByVal location As GeoLocationInformation)
+        If location Is Nothing Then Return
+        Dim provider As New WorldWeatherProvider()
+        provider.RequestCurrentConditions(location, Sub(info)
+                                                        DirectCast(RadMap1.Items(0), DynamicLayer).Items.Add(info)
+                                                        RadMap1.Center = location.Center
+                                                    End Sub)
     End Sub
 
 
@@ -126,7 +139,14 @@ HtmlPage.Document.DocumentUri, "Awesome new Silverlight demo by Telerik")
     End Sub
 
     Private Sub searchCombo_SelectionChanged(sender As Object, e As Telerik.Windows.Controls.SelectionChangedEventArgs)
+        ShowWeather(TryCast(Me.searchCombo.SelectedItem, GeoLocationInformation))
         Me.RadMap1.Focus()
+    End Sub
+
+    Private Sub searchCombo_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Input.KeyEventArgs) Handles searchCombo.KeyUp
+        If e.Key = System.Windows.Input.Key.Enter Then
+            SearchHelper.SearchLocationWWO(Me.searchCombo.Text, Sub(places) Me.searchCombo.ItemsSource = places)
+        End If
     End Sub
 
     Private Sub searchCombo_LostFocus(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs)

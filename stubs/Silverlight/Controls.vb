@@ -126,9 +126,9 @@ Namespace System.Windows.Controls.Primitives
                 Return checkedValue
             End Get
             Set(ByVal value As Boolean?)
-                Dim wasChecked = (checkedValue = True)
+                Dim wasChecked = checkedValue.GetValueOrDefault()
                 checkedValue = value
-                If value = True AndAlso Not wasChecked Then RaiseEvent Checked(Me, New RoutedEventArgs())
+                If value.GetValueOrDefault() AndAlso Not wasChecked Then RaiseEvent Checked(Me, New RoutedEventArgs())
             End Set
         End Property
     End Class
