@@ -63,6 +63,8 @@ Public Class PageTests
         Dim current = DirectCast(started.Layer.Items(0), WeatherInfo)
         Assert.Equal(" Sofia", current.LocationInfo.FriendlyDisplayName)
         Assert.Equal(21, current.CurrentConditions.TempC)
+        Assert.IsType(Of Expression.Blend.DataStore.DataStore.DataStore)(started.Application.Resources("DataStore"))
+        Assert.IsType(Of Expression.Blend.SampleData.SampleDataSource.SampleDataSource)(started.Application.Resources("SampleDataSource"))
 
         Dim trackEventCalls = Function() HtmlPage.Window.Requests.Where(Function(request) request = "invoke trackEvent(Weather Station, Main page loaded, Weather Station opened)").Count()
         Assert.Equal(1, trackEventCalls())
