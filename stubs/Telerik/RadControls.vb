@@ -72,12 +72,10 @@ Namespace Telerik.Windows.Controls.Map
     Public Class BingMapProvider
         Public Sub New(ByVal mode As MapMode, ByVal labelVisible As Boolean, ByVal applicationId As String)
             Me.Mode = mode
-            Me.IsLabelVisible = labelVisible
             Me.ApplicationId = applicationId
         End Sub
 
         Public ReadOnly Property Mode As MapMode
-        Public ReadOnly Property IsLabelVisible As Boolean
         Public ReadOnly Property ApplicationId As String
         Public Property MinZoomLevel As Integer
         Public Property MaxZoomLevel As Integer
