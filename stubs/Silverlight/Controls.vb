@@ -40,17 +40,11 @@ Namespace System.Windows.Controls
     End Class
 
     Public Class Grid
-        Inherits FrameworkElement
-
-        Public Sub New()
-            Children = New ItemCollection(Me)
-        End Sub
+        Inherits ItemsControl
 
         Public ReadOnly Property Children As ItemCollection
-
-        Protected Overrides ReadOnly Property LogicalChildren As IEnumerable(Of FrameworkElement)
             Get
-                Return Children.OfType(Of FrameworkElement)()
+                Return Items
             End Get
         End Property
     End Class
