@@ -24,13 +24,14 @@ Public Class SearchHelper
         hostAddress = WeatherServiceHelper.GetHostAddress()
     End Sub
     Public Shared Sub GetBingMapsAppId(completedCallback As Action(Of String))
-        ' The id is fetched once and cached. When it is already cached, nothing happens and
-        ' completedCallback is not called.
+        ' The id is fetched once and cached. When it is already cached, or the call fails, nothing
+        ' happens and completedCallback is not called.
         If String.IsNullOrEmpty(bingMapsApplicationId) Then
             Dim service = New WeatherServiceClient()
 
             service.Endpoint.Address = hostAddress
             AddHandler service.GetBingMapsAplicationIdCompleted, Function(s, e)
+                                                                      If e.Error IsNot Nothing Then Return Nothing
                                                                       bingMapsApplicationId = e.Result
                                                                       completedCallback(bingMapsApplicationId)
                                                                       Return Nothing
@@ -50,7 +51,8 @@ Public Class SearchHelper
 
                                                       service.Endpoint.Address = hostAddress
                                                       AddHandler service.GetLocationDataCompleted, Function(s, e)
-                                                                                                       Dim results = ParseLocationsInformation(e.Result)
+                                                                                                       ' A failed call finds no places.
+                                                                                                       Dim results = If(e.Error Is Nothing, ParseLocationsInformation(e.Result), New List(Of GeoLocationInformation)())
                                                                                                        onSearchComplete(results)
                                                                                                        Return Nothing
                                                                                                    End Function
@@ -68,9 +70,9 @@ Public Class SearchHelper
 
                                                       service.Endpoint.Address = hostAddress
                                                       AddHandler service.GetCurrentLocationCompleted, Function(s, e)
-                                                                                                          ' onSearchComplete receives Nothing when the reply
-                                                                                                          ' contains no result element.
-                                                                                                          Dim result = ParseLocationsInformation(e.Result).FirstOrDefault()
+                                                                                                          ' onSearchComplete receives Nothing when the call
+                                                                                                          ' fails or the reply contains no result element.
+                                                                                                          Dim result = If(e.Error Is Nothing, ParseLocationsInformation(e.Result).FirstOrDefault(), Nothing)
                                                                                                           onSearchComplete(result)
                                                                                                           Return Nothing
                                                                                                       End Function

@@ -18,6 +18,12 @@ Public Class WorldWeatherProvider
         ' The handler is attached before GetDataAsync is called, so the completion cannot arrive
         ' before anything is listening.
         AddHandler client.GetDataCompleted, Function(s, e)
+                                                ' A failed call is answered as a reply without
+                                                ' weather: only LocationInfo is set.
+                                                If e.Error IsNot Nothing Then
+                                                    completedCallback(info)
+                                                    Return Nothing
+                                                End If
                                                 Dim result = XElement.Parse(e.Result, System.Xml.Linq.LoadOptions.None)
 
                                                 Dim errorCount = result.Descendants("error").Count()

@@ -17,14 +17,21 @@ Friend Module WeatherServiceFixture
 
     Public Sub Start()
         If serviceHost IsNot Nothing Then Return
-        Dim listener As New TcpListener(IPAddress.Loopback, 0)
-        listener.Start()
-        Dim port = DirectCast(listener.LocalEndpoint, IPEndPoint).Port
-        listener.Stop()
+        Dim port = FreePort()
         serviceHost = Program.Host(New Uri("http://127.0.0.1:" & port & "/WeatherService.svc"))
         HtmlPage.Document.DocumentUri = New Uri("http://127.0.0.1:" & port & "/Default.html")
         SearchHelper.InitializeHostAddress()
     End Sub
+
+    ''' <summary>
+    ''' A loopback port that nothing listens on.
+    ''' </summary>
+    Public Function FreePort() As Integer
+        Dim listener As New TcpListener(IPAddress.Loopback, 0)
+        listener.Start()
+        FreePort = DirectCast(listener.LocalEndpoint, IPEndPoint).Port
+        listener.Stop()
+    End Function
 
     ''' <summary>
     ''' Starts a call that answers through a callback, and waits for the answer.

@@ -1,3 +1,4 @@
+Imports System.Windows.Browser
 Imports WeatherMonitor
 Imports Xunit
 
@@ -54,5 +55,23 @@ Public Class WeatherServiceTests
         Assert.Same(place, info.LocationInfo)
         Assert.Null(info.CurrentConditions)
         Assert.Null(info.Forecast)
+    End Sub
+
+    <Fact>
+    Public Sub FailedCallsAnswerAsFindingNothing()
+        Dim pageUri = HtmlPage.Document.DocumentUri
+        HtmlPage.Document.DocumentUri = New Uri("http://127.0.0.1:" & FreePort() & "/Default.html")
+        SearchHelper.InitializeHostAddress()
+        Try
+            Assert.Empty(Answer(Of List(Of GeoLocationInformation))(Sub(done) SearchHelper.SearchLocationWWO("SAN", done)))
+            Assert.Null(Answer(Of GeoLocationInformation)(AddressOf SearchHelper.GetCurrentLocationInfo))
+            Dim place As New GeoLocationInformation() With {.Latitude = 42.7, .Longitude = 23.3}
+            Dim info = Answer(Of WeatherInfo)(Sub(done) Call New WorldWeatherProvider().RequestCurrentConditions(place, done))
+            Assert.Same(place, info.LocationInfo)
+            Assert.Null(info.CurrentConditions)
+        Finally
+            HtmlPage.Document.DocumentUri = pageUri
+            SearchHelper.InitializeHostAddress()
+        End Try
     End Sub
 End Class
