@@ -31,6 +31,7 @@ Public Class SearchHelper
 
             service.Endpoint.Address = hostAddress
             AddHandler service.GetBingMapsAplicationIdCompleted, Function(s, e)
+                                                                      service.CloseAsync()
                                                                       If e.Error IsNot Nothing Then Return Nothing
                                                                       bingMapsApplicationId = e.Result
                                                                       completedCallback(bingMapsApplicationId)
@@ -51,6 +52,7 @@ Public Class SearchHelper
 
                                                       service.Endpoint.Address = hostAddress
                                                       AddHandler service.GetLocationDataCompleted, Function(s, e)
+                                                                                                       service.CloseAsync()
                                                                                                        ' A failed call finds no places.
                                                                                                        Dim results = If(e.Error Is Nothing, ParseLocationsInformation(e.Result), New List(Of GeoLocationInformation)())
                                                                                                        onSearchComplete(results)
@@ -70,6 +72,7 @@ Public Class SearchHelper
 
                                                       service.Endpoint.Address = hostAddress
                                                       AddHandler service.GetCurrentLocationCompleted, Function(s, e)
+                                                                                                          service.CloseAsync()
                                                                                                           ' onSearchComplete receives Nothing when the call
                                                                                                           ' fails or the reply contains no result element.
                                                                                                           Dim result = If(e.Error Is Nothing, ParseLocationsInformation(e.Result).FirstOrDefault(), Nothing)

@@ -18,6 +18,7 @@ Public Class WorldWeatherProvider
         ' The handler is attached before GetDataAsync is called, so the completion cannot arrive
         ' before anything is listening.
         AddHandler client.GetDataCompleted, Function(s, e)
+                                                client.CloseAsync()
                                                 ' A failed call is answered as a reply without
                                                 ' weather: only LocationInfo is set.
                                                 If e.Error IsNot Nothing Then
