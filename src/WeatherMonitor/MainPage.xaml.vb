@@ -46,7 +46,7 @@ Partial Public Class MainPage
 
     Private Sub OnFacebookButtonClick(ByVal sender As Object, ByVal e As RoutedEventArgs)
         Dim url As String = String.Format("http://www.facebook.com/sharer.php?u={0}&t={1}",
-HtmlPage.Document.DocumentUri, "Awesome new Silverlight demo by Telerik")
+HttpUtility.UrlEncode(HtmlPage.Document.DocumentUri.ToString()), "Awesome new Silverlight demo by Telerik")
 
         HtmlPage.Window.Navigate(New Uri(url), "_blank")
     End Sub

@@ -100,8 +100,14 @@ Public Class PageTests
     End Sub
 
     <Fact>
-    Public Sub FacebookSharesThePageAddress()
-        Assert.StartsWith("navigate _blank http://www.facebook.com/sharer.php?u=" & HtmlPage.Document.DocumentUri.AbsoluteUri & "&t=", ClickAndGetNavigation("facebookButton"))
+    Public Sub FacebookSharesThePageAddressEncoded()
+        Dim pageUri = HtmlPage.Document.DocumentUri
+        HtmlPage.Document.DocumentUri = New Uri(pageUri, "Default.html?lang=en&units=US")
+        Try
+            Assert.StartsWith("navigate _blank http://www.facebook.com/sharer.php?u=http%3A%2F%2F127.0.0.1%3A" & pageUri.Port & "%2FDefault.html%3Flang%3Den%26units%3DUS&t=", ClickAndGetNavigation("facebookButton"))
+        Finally
+            HtmlPage.Document.DocumentUri = pageUri
+        End Try
     End Sub
 
     <Fact>
