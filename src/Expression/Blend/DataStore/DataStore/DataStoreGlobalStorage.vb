@@ -36,11 +36,10 @@ Public Class DataStoreGlobalStorage
     Public Sub OnPropertyChanged(ByVal [property] As String)
         ' Collected stores are skipped but stay in the list.
         For Each reference As WeakReference In registrar
-            If Not reference.IsAlive Then
+            Dim store As DataStore = CType(reference.Target, DataStore)
+            If store Is Nothing Then
                 Continue For
             End If
-
-            Dim store As DataStore = CType(reference.Target, DataStore)
             store.FirePropertyChanged([property])
         Next
     End Sub
