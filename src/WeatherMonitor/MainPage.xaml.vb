@@ -17,15 +17,12 @@ Partial Public Class MainPage
     Public Sub New()
         InitializeComponent()
 
-        SearchHelper.GetBingMapsAppId(Function(result)
+        SearchHelper.GetBingMapsAppId(Sub(result)
                                           Dim bingMapProvider As New BingMapProvider(MapMode.Road, False, result)
                                           bingMapProvider.MinZoomLevel = 4
                                           bingMapProvider.MaxZoomLevel = 10
                                           RadMap1.Provider = bingMapProvider
-                                          ' The callback has to be a Function, so it returns
-                                          ' Nothing.
-                                          Return Nothing
-                                      End Function)
+                                      End Sub)
 
         AddHandler Loaded, AddressOf MainPage_Loaded
         SearchHelper.GetCurrentLocationInfo(AddressOf ShowWeather)

@@ -30,13 +30,12 @@ Public Class SearchHelper
             Dim service = New WeatherServiceClient()
 
             service.Endpoint.Address = hostAddress
-            AddHandler service.GetBingMapsAplicationIdCompleted, Function(s, e)
+            AddHandler service.GetBingMapsAplicationIdCompleted, Sub(s, e)
                                                                       service.CloseAsync()
-                                                                      If e.Error IsNot Nothing Then Return Nothing
+                                                                      If e.Error IsNot Nothing Then Return
                                                                       bingMapsApplicationId = e.Result
                                                                       completedCallback(bingMapsApplicationId)
-                                                                      Return Nothing
-                                                                  End Function
+                                                                  End Sub
 
             service.GetBingMapsAplicationIdAsync()
         End If
@@ -47,42 +46,38 @@ Public Class SearchHelper
 
         ' The client is created and the request is started on the UI dispatcher. Results arrive
         ' through the completed event.
-        Deployment.Current.Dispatcher.BeginInvoke(Function()
+        Deployment.Current.Dispatcher.BeginInvoke(Sub()
                                                       Dim service = New WeatherServiceClient()
 
                                                       service.Endpoint.Address = hostAddress
-                                                      AddHandler service.GetLocationDataCompleted, Function(s, e)
+                                                      AddHandler service.GetLocationDataCompleted, Sub(s, e)
                                                                                                        service.CloseAsync()
                                                                                                        ' A failed call finds no places.
                                                                                                        Dim results = If(e.Error Is Nothing, ParseLocationsInformation(e.Result), New List(Of GeoLocationInformation)())
                                                                                                        onSearchComplete(results)
-                                                                                                       Return Nothing
-                                                                                                   End Function
+                                                                                                   End Sub
 
                                                       service.GetLocationDataAsync(searchString)
-                                                      Return Nothing
-                                                  End Function)
+                                                  End Sub)
 
     End Sub
 
 
     Public Shared Sub GetCurrentLocationInfo(onSearchComplete As Action(Of GeoLocationInformation))
-        Deployment.Current.Dispatcher.BeginInvoke(Function()
+        Deployment.Current.Dispatcher.BeginInvoke(Sub()
                                                       Dim service = New WeatherServiceClient()
 
                                                       service.Endpoint.Address = hostAddress
-                                                      AddHandler service.GetCurrentLocationCompleted, Function(s, e)
+                                                      AddHandler service.GetCurrentLocationCompleted, Sub(s, e)
                                                                                                           service.CloseAsync()
                                                                                                           ' onSearchComplete receives Nothing when the call
                                                                                                           ' fails or the reply contains no result element.
                                                                                                           Dim result = If(e.Error Is Nothing, ParseLocationsInformation(e.Result).FirstOrDefault(), Nothing)
                                                                                                           onSearchComplete(result)
-                                                                                                          Return Nothing
-                                                                                                      End Function
+                                                                                                      End Sub
 
                                                       service.GetCurrentLocationAsync()
-                                                      Return Nothing
-                                                  End Function)
+                                                  End Sub)
 
     End Sub
 

@@ -17,13 +17,13 @@ Public Class WorldWeatherProvider
         info.LocationInfo = location
         ' The handler is attached before GetDataAsync is called, so the completion cannot arrive
         ' before anything is listening.
-        AddHandler client.GetDataCompleted, Function(s, e)
+        AddHandler client.GetDataCompleted, Sub(s, e)
                                                 client.CloseAsync()
                                                 ' A failed call is answered as a reply without
                                                 ' weather: only LocationInfo is set.
                                                 If e.Error IsNot Nothing Then
                                                     completedCallback(info)
-                                                    Return Nothing
+                                                    Return
                                                 End If
                                                 Dim result = XElement.Parse(e.Result, System.Xml.Linq.LoadOptions.None)
 
@@ -35,7 +35,7 @@ Public Class WorldWeatherProvider
                                                 ' Forecast stay unset.
                                                 If (errorCount > 0 OrElse noData) Then
                                                     completedCallback(info)
-                                                    Return Nothing
+                                                    Return
                                                 End If
                                                 Dim currentCondition As New WeatherConditions()
 
@@ -98,8 +98,7 @@ Public Class WorldWeatherProvider
                                                     info.Forecast.Add(forecast)
                                                 Next
                                                 completedCallback(info)
-                                                Return Nothing
-                                            End Function
+                                            End Sub
         client.GetDataAsync(location.Latitude, location.Longitude)
     End Sub
 
