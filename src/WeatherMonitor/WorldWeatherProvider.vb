@@ -1,7 +1,6 @@
 Imports WeatherMonitor.ServiceReference1
 Imports System.Linq
 Imports System.Xml.Linq
-Imports WeatherMonitor
 Namespace WeatherMonitor
 ''' <summary>
 ''' Fetches current conditions and the forecast for a location from the weather service, and parses
@@ -64,8 +63,7 @@ Public Class WorldWeatherProvider
                                                 ' the same under any user culture, so "0.2" reads as
                                                 ' 0.2.
                                                 currentCondition.Precipity = Convert.ToDouble(result.Descendants("precipMM").First().Value, System.Globalization.CultureInfo.InvariantCulture)
-                                                Dim current = currentCondition
-                                                info.CurrentConditions = current
+                                                info.CurrentConditions = currentCondition
 
 
                                                 info.Forecast = New List(Of WeatherConditions)()
