@@ -16,15 +16,7 @@ Public Class DataStoreGlobalStorage
         registrar = New List(Of WeakReference)()
     End Sub
 
-    Private privateLoading As Boolean
     Public Property Loading() As Boolean
-        Get
-            Return privateLoading
-        End Get
-        Set(ByVal value As Boolean)
-            privateLoading = value
-        End Set
-    End Property
 
     Private registrar As List(Of WeakReference)
     Public Shared Singleton As DataStoreGlobalStorage
