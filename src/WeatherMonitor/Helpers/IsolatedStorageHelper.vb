@@ -40,8 +40,7 @@ Public Class IsolatedStorageHelper
                 Using isolatedStream As New IsolatedStorageFileStream(fileName, FileMode.OpenOrCreate, storage)
 
                     Using stream As New StreamReader(isolatedStream)
-                        Dim line As String = String.Empty
-                        line = stream.ReadLine()
+                        Dim line As String = stream.ReadLine()
 
                         ' Lines are joined without separators, so line breaks in saved data are
                         ' lost: "a", newline, "b" reads back as "ab".
