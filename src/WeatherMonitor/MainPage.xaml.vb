@@ -71,7 +71,7 @@ HttpUtility.UrlEncode(HtmlPage.Document.DocumentUri.ToString()), "Awesome new Si
 
                 ' The calculation of the distance between points will not be correct for large distances (like from Sofia to San Francisco), but it is appropriate for use in this scenraio.
 
-                Dim currentPointerLength As Double = Math.Sqrt((((Math.Pow(Math.Abs((currentWeatherInfo.LocationInfo.Longitude - location.Longitude)), 2)) + ((Math.Pow(Math.Abs((currentWeatherInfo.LocationInfo.Latitude - location.Latitude)), 2))))))
+                Dim currentPointerLength As Double = Math.Sqrt(Math.Pow(Math.Abs(currentWeatherInfo.LocationInfo.Longitude - location.Longitude), 2) + Math.Pow(Math.Abs(currentWeatherInfo.LocationInfo.Latitude - location.Latitude), 2))
 
 
                 ' For example, with the centre at (10, 20) and a place at (13, 24), the length is
